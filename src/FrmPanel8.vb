@@ -1,0 +1,17 @@
+Partial Public Class FrmPanel8
+    ''' <summary>
+    ''' Default wikonstructor.
+    ''' </summary>
+    Public Sub New()
+        ' Required for Windows Form Designer support.
+        Me.InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' On closing events
+    ''' </summary>
+    Protected Overrides Sub FrmPanelFormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        frmpanel(8) = IntPtr.Zero
+        Me.Dispose()
+    End Sub
+End Class

@@ -1,0 +1,101 @@
+Imports System.Windows.Forms.VisualStyles
+Imports System.Windows.Forms.VisualStyles.VisualStyleRenderer
+Imports System.Runtime.InteropServices
+
+
+Partial Public Class FrmRegister
+    ''' <summary>
+    ''' On paint panel.
+    ''' </summary>
+    Private Sub FrmRegister(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Panel1.Paint
+        Dim rect As New Rectangle(0, 0, Panel1.Width, Panel1.Height)
+        ControlPaint.DrawBorder(e.Graphics, rect, Color.DarkGray, ButtonBorderStyle.Solid)
+    End Sub
+
+    ''' <summary>
+    ''' On form closed.
+    ''' </summary>
+    Private Sub FrmRegister(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        Me.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' On load form, graphics buttons...
+    ''' </summary>
+    Private Sub FrmRegister(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        Me.btnConfirm.Enabled = False
+        Me.btnConfirm.BackColor = Color.LightGray
+        Me.btnConfirm.ForeColor = Color.Gray
+        Me.btnConfirm.Font = New Font(Me.btnConfirm.Font, FontStyle.Italic)
+        Me.Icon = GetAppIcon()
+        If Not Globals.cf.Password = String.Empty Then
+            Me.txtPassword.Text = Globals.cf.Password
+            Me.btnCancel.Select()
+        Else
+            Me.txtPassword.Select()
+        End If
+        Globals.cf.MyCode = UCase(XORWithKey(Globals.cf.UserName)).Substring(0, 12).Replace("="c, "A"c).Replace("/"c, "0"c).Replace("*"c, "C"c).Replace("+"c, "6"c).Replace("-"c, "K"c)
+        Globals.cf.Save()
+        Me.TxtCode.Text = Globals.cf.MyCode
+    End Sub
+
+    ''' <summary>
+    ''' ON CANCEL button.
+    ''' </summary>
+    Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' On Confirm button.
+    ''' </summary>
+    Private Sub btnConfirm_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnConfirm.Click
+        If (Me.txtPassword.Text = String.Empty) Then
+            Me.txtPassword.Select()
+            Return
+        End If
+        If (Me.txtPassword.Text.Length <> 12) Then
+            Me.txtPassword.Text = String.Empty
+            Me.txtPassword.Select()
+            Return
+        End If
+
+        If UCase(XOR2(Globals.cf.MyCode)).Substring(0, 12).Replace("="c, "A"c).Replace("/"c, "K"c).Replace("*"c, "C"c).Replace("+"c, "6"c).Replace("-"c, "K"c).Replace("0"c, "O"c) <> UCase(Me.txtPassword.Text) Then
+            Dialogs.getInstance.getFrmInfo.pib.Image = SystemIcons.Error.ToBitmap
+            Dialogs.getInstance.getFrmInfo.lblmsg.Text = GetTextSerialInvalid()
+            Dialogs.getInstance.getFrmInfo.ShowDialog()
+            Dialogs.getInstance.getFrmInfo.Dispose()
+            Me.btnConfirm.Enabled = False
+            Me.txtPassword.Select()
+        Else
+            XORWithKey()
+            Globals.cf.Password = Me.txtPassword.Text
+            Globals.cf.Save()
+            Me.DialogResult = Windows.Forms.DialogResult.OK
+            Me.Close()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' On text changed in text box.
+    ''' </summary>
+    Private Sub txtPassword_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtPassword.TextChanged
+        Me.btnConfirm.Enabled = False
+        Me.btnConfirm.BackColor = Color.LightGray
+        Me.btnConfirm.ForeColor = Color.Gray
+        Me.btnConfirm.Font = New Font(Me.btnConfirm.Font, FontStyle.Italic)
+        If Me.txtPassword.Text.Length <> 12 Then Return
+        Me.btnConfirm.Enabled = True
+        Me.btnConfirm.BackColor = Color.Gainsboro
+        Me.btnConfirm.ForeColor = Color.Black
+        Me.btnConfirm.Font = New Font(Me.btnConfirm.Font, FontStyle.Regular)
+    End Sub
+
+    ''' <summary>
+    ''' Button Buy, shows the offer dialog.
+    ''' </summary>
+    Private Sub btnBuy_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnBuy.Click
+        Dialogs.getInstance.getFrmOfferRegister.ShowDialog()
+    End Sub
+End Class

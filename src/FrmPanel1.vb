@@ -84,10 +84,10 @@ Public Class FrmPanel1
         If Me.isClosing Then Return 'la chiusura può essere chiamata 2 volte
         Try
             Me.Visible = False
-            My.Forms.ResizeLStart.LCont.Text = Texts.TimeStamp() & "***********" & Status.OpenPanels.ToString(CultureInfo.CurrentCulture) & Texts.PanelsSuffix() 'mostra quanti pannelli sono aperti
-            Me.checkpoint = 901
             ' Pairs with the increment in FrmPanel_Load.
             Status.OpenPanels -= 1 'diminuisce il numero di PS aperti (uno in meno)
+            My.Forms.ResizeLStart.LCont.Text = Texts.TimeStamp() & "***********" & Status.OpenPanels.ToString(CultureInfo.CurrentCulture) & Texts.PanelsSuffix() 'mostra quanti pannelli sono aperti
+            Me.checkpoint = 901
 
             Me.TimerPosizione.Stop()
             Me.Timer_TrovaHH.Stop()

@@ -11,7 +11,7 @@ Partial Public Class FrmPanel18
     ''' On closing events
     ''' </summary>
     Protected Overrides Sub FrmPanelFormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
-        frmpanel(18) = IntPtr.Zero
+        Globals.PanelHandles(18) = IntPtr.Zero
         Me.Dispose()
     End Sub
 End Class

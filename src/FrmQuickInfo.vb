@@ -11,8 +11,8 @@ Partial Public Class FrmQuickInfo
     ''' On Form Closing
     ''' </summary>
     Private Sub FrmQuickInfoClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        Globals.cf.ShowInfoQuick = Not (Me.chkShow.Checked)
-        Globals.cf.Save()
+        My.Settings.ShowInfoQuick = Not (Me.chkShow.Checked)
+        My.Settings.Save()
     End Sub
 
     ''' <summary>
@@ -27,7 +27,7 @@ Partial Public Class FrmQuickInfo
     ''' </summary>
     Private Sub FrmQuickInfoLoad(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Me.Icon = GetAppIcon()
-        Me.chkShow.Checked = Not Globals.cf.ShowInfoQuick
+        Me.chkShow.Checked = Not My.Settings.ShowInfoQuick
     End Sub
 
     ''' <summary>

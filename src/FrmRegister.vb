@@ -28,15 +28,15 @@ Partial Public Class FrmRegister
         Me.btnConfirm.ForeColor = Color.Gray
         Me.btnConfirm.Font = New Font(Me.btnConfirm.Font, FontStyle.Italic)
         Me.Icon = GetAppIcon()
-        If Not Globals.cf.Password = String.Empty Then
-            Me.txtPassword.Text = Globals.cf.Password
+        If Not My.Settings.Password = String.Empty Then
+            Me.txtPassword.Text = My.Settings.Password
             Me.btnCancel.Select()
         Else
             Me.txtPassword.Select()
         End If
-        Globals.cf.MyCode = UCase(XORWithKey(Globals.cf.UserName)).Substring(0, 12).Replace("="c, "A"c).Replace("/"c, "0"c).Replace("*"c, "C"c).Replace("+"c, "6"c).Replace("-"c, "K"c)
-        Globals.cf.Save()
-        Me.TxtCode.Text = Globals.cf.MyCode
+        My.Settings.MyCode = UCase(XORWithKey(My.Settings.UserName)).Substring(0, 12).Replace("="c, "A"c).Replace("/"c, "0"c).Replace("*"c, "C"c).Replace("+"c, "6"c).Replace("-"c, "K"c)
+        My.Settings.Save()
+        Me.TxtCode.Text = My.Settings.MyCode
     End Sub
 
     ''' <summary>
@@ -61,17 +61,17 @@ Partial Public Class FrmRegister
             Return
         End If
 
-        If UCase(XOR2(Globals.cf.MyCode)).Substring(0, 12).Replace("="c, "A"c).Replace("/"c, "K"c).Replace("*"c, "C"c).Replace("+"c, "6"c).Replace("-"c, "K"c).Replace("0"c, "O"c) <> UCase(Me.txtPassword.Text) Then
-            Dialogs.getInstance.getFrmInfo.pib.Image = SystemIcons.Error.ToBitmap
-            Dialogs.getInstance.getFrmInfo.lblmsg.Text = GetTextSerialInvalid()
-            Dialogs.getInstance.getFrmInfo.ShowDialog()
-            Dialogs.getInstance.getFrmInfo.Dispose()
+        If Not Status.PasswordMatches(My.Settings.MyCode, Me.txtPassword.Text) Then
+            My.Forms.FrmError.pictureboxError.Image = SystemIcons.Error.ToBitmap
+            My.Forms.FrmError.LblError.Text = GetTextSerialInvalid()
+            My.Forms.FrmError.ShowDialog()
+            My.Forms.FrmError.Dispose()
             Me.btnConfirm.Enabled = False
             Me.txtPassword.Select()
         Else
             XORWithKey()
-            Globals.cf.Password = Me.txtPassword.Text
-            Globals.cf.Save()
+            My.Settings.Password = Me.txtPassword.Text
+            My.Settings.Save()
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
         End If
@@ -96,6 +96,6 @@ Partial Public Class FrmRegister
     ''' Button Buy, shows the offer dialog.
     ''' </summary>
     Private Sub btnBuy_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnBuy.Click
-        Dialogs.getInstance.getFrmOfferRegister.ShowDialog()
+        My.Forms.FrmOfferRegister.ShowDialog()
     End Sub
 End Class

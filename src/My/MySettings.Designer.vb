@@ -142,7 +142,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("1200")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("AC00")>  _
         Public Property ShowMode() As String
             Get
                 Return CType(Me("ShowMode"),String)
@@ -248,4 +248,20 @@ Namespace My
             End Set
         End Property
     End Class
+End Namespace
+
+Namespace My
+    
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Module MySettingsProperty
+        
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As Global.pswinsviewer.My.MySettings
+            Get
+                Return Global.pswinsviewer.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace

@@ -1,0 +1,46 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class ResizeLStart
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.LCont = New System.Windows.Forms.Label()
+        Me.SuspendLayout()
+        '
+        'LCont
+        '
+        Me.LCont.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.LCont.Name = "LCont"
+        Me.LCont.Text = "0 panels open"
+        Me.LCont.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'ResizeLStart
+        '
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.Color.Gainsboro
+        Me.ClientSize = New System.Drawing.Size(260, 40)
+        Me.Controls.Add(Me.LCont)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.MaximizeBox = False
+        Me.Name = "ResizeLStart"
+        Me.Text = "pswinsviewer"
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents LCont As System.Windows.Forms.Label
+End Class

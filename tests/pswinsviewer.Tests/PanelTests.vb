@@ -1,0 +1,89 @@
+Imports System.Globalization
+Imports System.IO
+Imports pswinsviewer
+
+''' <summary>
+''' A panel over a table window, shown as the start form shows it.
+''' </summary>
+Public Class PanelTests
+    Implements IDisposable
+
+    Private Const Hand1 As String = "Game #1001: NL Hold'em 0.01/0.02***********) collected hero: seat 3***********villain: seat 4***********table info***********hero: posts €0.02***********Seat 1 is the button***********hero:calls €0.04***********ante flop***********hero:bets €0.10***********villain: raises***********hero:calls €0.20***********x res.  y***********) flop summary***********) collected hero: won €0.50"
+    Private Const Hand2 As String = "Game #1002: NL Hold'em 0.01/0.02***********) collected hero: seat 3***********villain: seat 4***********table info***********hero: posts $0.01***********Seat 1 is the button***********hero:folds collected (5)***********ante flop***********) flop summary***********) collected hero: lost"
+
+    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "pswv-tests-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly table As New Form()
+
+    Public Sub New()
+        Directory.CreateDirectory(Me.folder)
+        Globals.HandHistoryFolder = Me.folder
+        Globals.Licensed = False
+        Globals.GamesRead = 0
+        Globals.TotalProfit = 0
+        Status.OpenPanels = 0
+        pswinsviewer.My.Settings.UserName = "hero"
+        Me.table.Text = "Alpha - 0.01/0.02"
+        Me.table.StartPosition = FormStartPosition.Manual
+        Me.table.SetBounds(100, 100, 800, 600)
+        Me.table.Show()
+        PumpUntil(Function() False, 300)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Me.table.Close()
+        Me.table.Dispose()
+        Directory.Delete(Me.folder, True)
+    End Sub
+
+    ''' <summary>
+    ''' What the start form does for a table window: fill slot 1, then create and show FrmPanel1.
+    ''' </summary>
+    Private Function OpenPanel() As FrmPanel1
+        Globals.PanelHandles(1) = Me.table.Handle
+        Globals.PsWindowHandle = Me.table.Handle
+        Dim panel As New FrmPanel1()
+        panel.Show()
+        Return panel
+    End Function
+
+    <Fact>
+    Public Sub UnregisteredPanelShowsLicenceErrorAndCloses()
+        Status.IsRegistered = False
+        Using closer As New Timer()
+            Dim shown As List(Of String) = CloseErrorDialogs(closer)
+            Dim panel As FrmPanel1 = Me.OpenPanel()
+            Assert.True(PumpUntil(Function() panel.IsDisposed, 5000))
+            Assert.Equal({Messages.LicenceError()}, shown)
+            Assert.Equal(IntPtr.Zero, Globals.PanelHandles(1))
+            Assert.Equal(0, Status.OpenPanels)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RegisteredPanelCountsAppendedHandsOnce()
+        Dim settings = pswinsviewer.My.Settings
+        settings.ShowMode = CStr(settings.Properties("ShowMode").DefaultValue)
+        Status.IsRegistered = True
+        Dim panel As FrmPanel1 = Me.OpenPanel()
+        Assert.True(PumpUntil(Function() panel.Visible AndAlso panel.Opacity = 1, 5000))
+        Assert.Equal(1, panel.lblMyWins.Left)
+        Assert.Equal(panel.lblMyWins.Right + 1, panel.lblTotHands.Left)
+
+        Dim file As String = Path.Combine(Me.folder, "HH20261216 Alpha - 0.01-0.02 - NL Hold'em.txt")
+        IO.File.AppendAllText(file, Hand1 & vbCrLf & Hand2 & vbCrLf)
+        Assert.True(PumpUntil(Function() panel.lblTotHands.Text = "2", 10000))
+        Assert.Equal(0.13.ToString("0.00", CultureInfo.CurrentCulture), panel.lblMyWins.Text)
+        Assert.Equal("1", panel.lblVPIPHands.Text)
+
+        IO.File.AppendAllText(file, Hand2 & vbCrLf)
+        PumpUntil(Function() False, 4000)
+        Assert.Equal("2", panel.lblTotHands.Text)
+
+        Dim totals As FrmTotal = pswinsviewer.My.MyProject.Forms.FrmTotal
+        Assert.Equal("2", totals.lblGames.Text)
+        Assert.Equal(0.13.ToString("0.00", CultureInfo.CurrentCulture), totals.lblProfit.Text)
+        panel.Close()
+        Assert.Equal(0, Status.OpenPanels)
+        Assert.EndsWith("***********0" & Texts.PanelsSuffix(), pswinsviewer.My.MyProject.Forms.ResizeLStart.LCont.Text)
+    End Sub
+End Class

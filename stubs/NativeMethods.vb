@@ -218,10 +218,9 @@ Friend NotInheritable Class NativeMethods
     ''' </summary>
     Friend Shared Function FindWindowEx(ByVal hwndParent As IntPtr, ByVal hwndChildAfter As IntPtr, ByVal lpszClass As String, ByVal lpszWindow As String) As IntPtr
         Dim windows() As IntPtr = TopLevelWindows()
-        Dim start As Integer = 0
-        If hwndChildAfter <> IntPtr.Zero Then start = Array.IndexOf(windows, hwndChildAfter) + 1
-        If start <= 0 AndAlso hwndChildAfter <> IntPtr.Zero Then Return IntPtr.Zero
-        If start >= windows.Length Then Return IntPtr.Zero
-        Return windows(start)
+        ' IndexOf gives -1 for Zero (no window has that id), so the first window comes next.
+        Dim nextIndex As Integer = Array.IndexOf(windows, hwndChildAfter) + 1
+        If nextIndex = 0 AndAlso hwndChildAfter <> IntPtr.Zero OrElse nextIndex >= windows.Length Then Return IntPtr.Zero
+        Return windows(nextIndex)
     End Function
 End Class

@@ -10,7 +10,7 @@ Public Class DialogTests
     Public Sub RegisterDialogShowsCodeAndRefusesWrongPassword()
         Dim settings = pswinsviewer.My.Settings
         Status.IsRegistered = False
-        settings.UserName = "villain"
+        settings.UserName = String.Empty
         Using other As New FrmRegister()
             other.Show()
             Dim otherCode As String = other.TxtCode.Text

@@ -86,4 +86,15 @@ Public Class PanelTests
         Assert.Equal(0, Status.OpenPanels)
         Assert.EndsWith("***********0" & Texts.PanelsSuffix(), pswinsviewer.My.MyProject.Forms.ResizeLStart.LCont.Text)
     End Sub
+
+    <Fact>
+    Public Sub BuyInDialogIsFoundWhileOpen()
+        Assert.False(Globals.IsBuyInOpen())
+        Dim dialog As New Form() With {.Text = "Alpha " & Globals.BuyInTitle}
+        dialog.Show()
+        Assert.True(PumpUntil(Function() Globals.IsBuyInOpen(), 3000))
+        dialog.Close()
+        dialog.Dispose()
+        Assert.True(PumpUntil(Function() Not Globals.IsBuyInOpen(), 3000))
+    End Sub
 End Class

@@ -19,7 +19,9 @@ Partial Class ResizeLStart
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
         Me.LCont = New System.Windows.Forms.Label()
+        Me.TimerTables = New System.Windows.Forms.Timer(Me.components)
         Me.SuspendLayout()
         '
         'LCont
@@ -28,6 +30,10 @@ Partial Class ResizeLStart
         Me.LCont.Name = "LCont"
         Me.LCont.Text = "0 panels open"
         Me.LCont.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'TimerTables
+        '
+        Me.TimerTables.Interval = 1000
         '
         'ResizeLStart
         '
@@ -43,4 +49,5 @@ Partial Class ResizeLStart
 
     End Sub
     Friend WithEvents LCont As System.Windows.Forms.Label
+    Friend WithEvents TimerTables As System.Windows.Forms.Timer
 End Class

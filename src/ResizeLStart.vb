@@ -1,12 +1,13 @@
 Imports System.IO
 
 ''' <summary>
-''' The main window. Its label shows how many panels are open; closing it ends the program.
+''' The main window. Its label shows how many panels are open; closing it ends the program. While
+''' it is open, it lays a panel over each table window of the poker client.
 ''' </summary>
 Public Class ResizeLStart
     ''' <summary>
-    ''' Checks the saved password, asks for one when it does not match, and opens the totals and
-    ''' quick-info windows as the settings say.
+    ''' Checks the saved password, asks for one when it does not match, opens the totals and
+    ''' quick-info windows as the settings say, then starts looking for table windows.
     ''' </summary>
     Private Sub ResizeLStart_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Status.IsRegistered = Status.PasswordMatches(My.Settings.MyCode, My.Settings.Password)
@@ -21,7 +22,44 @@ Public Class ResizeLStart
             My.Forms.FrmQuickInfo.FrmQuickInfo(Me.CountHandHistoryFiles())
             My.Forms.FrmQuickInfo.Show()
         End If
+
+        Me.TimerTables.Start()
     End Sub
+
+    ''' <summary>
+    ''' Once a second, steps through the top-level windows; each table window that no slot of
+    ''' Globals.PanelHandles holds gets the first free slot N and a new FrmPanelN over it. A table
+    ''' with no free slot waits for one.
+    ''' </summary>
+    Private Sub TimerTables_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles TimerTables.Tick
+        ' Stopped while panels open: a panel's load may show a modal dialog, and this timer would
+        ' tick again inside it. A panel may also close this form, which ends the search.
+        Me.TimerTables.Stop()
+        Dim hwnd As IntPtr = NativeMethods.FindWindowEx(IntPtr.Zero, IntPtr.Zero, Nothing, Nothing)
+        Do While hwnd <> IntPtr.Zero AndAlso Not Me.IsDisposed
+            If IsTableTitle(Globals.GetWindowTitle(hwnd)) AndAlso Array.IndexOf(Globals.PanelHandles, hwnd) < 0 Then
+                Dim slot As Integer = Array.IndexOf(Globals.PanelHandles, IntPtr.Zero, 1)
+                If slot < 0 Then Exit Do
+                Globals.PanelHandles(slot) = hwnd
+                Globals.PsWindowHandle = hwnd
+                ' The panel classes are named by their slot: FrmPanel1 to FrmPanel18.
+                Dim panelType As Type = GetType(FrmPanel1).Assembly.GetType(GetType(FrmPanel1).Namespace & ".FrmPanel" & slot)
+                CType(Activator.CreateInstance(panelType), Form).Show()
+            End If
+            hwnd = NativeMethods.FindWindowEx(IntPtr.Zero, hwnd, Nothing, Nothing)
+        Loop
+        If Not Me.IsDisposed Then Me.TimerTables.Start()
+    End Sub
+
+    ''' <summary>
+    ''' True for a title of the shape FrmPanel1 reads: a table name, " - ", then the stakes, which
+    ''' hold a "/" (as in "Alpha - 0.01/0.02").
+    ''' </summary>
+    Private Shared Function IsTableTitle(ByVal title As String) As Boolean
+        title = title.Replace(Chr(160), " ")
+        Dim separator As Integer = title.IndexOf(" - ", StringComparison.Ordinal)
+        Return separator > 0 AndAlso title.IndexOf("/"c, separator + 3) > 0
+    End Function
 
     ''' <summary>
     ''' The hand history files (*.txt, subfolders included); 0 while the folder does not exist.

@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.Globalization
 Imports System.IO
 Imports pswinsviewer
@@ -85,6 +86,58 @@ Public Class PanelTests
         panel.Close()
         Assert.Equal(0, Status.OpenPanels)
         Assert.EndsWith("***********0" & Texts.PanelsSuffix(), pswinsviewer.My.MyProject.Forms.ResizeLStart.LCont.Text)
+    End Sub
+
+    <Fact>
+    Public Sub StartFormOpensPanelsOverTablesThatFollowThem()
+        Dim settings = pswinsviewer.My.Settings
+        settings.ShowTotWins = False
+        settings.ShowInfoQuick = False
+        Dim beta As New Form() With {.Text = "Beta - 0.02/0.05", .StartPosition = FormStartPosition.Manual}
+        beta.SetBounds(300, 150, 800, 600)
+        Dim lobby As New Form() With {.Text = "Lobby - 3 tables"}
+        ' The poker client's buy-in dialog; without it a second panel is refused.
+        Dim buyIn As New Form() With {.Text = Globals.BuyInTitle}
+        For Each window As Form In {beta, lobby, buyIn}
+            window.Show()
+        Next
+
+        Dim start As ResizeLStart = pswinsviewer.My.MyProject.Forms.ResizeLStart
+        Using closer As New Timer() With {.Interval = 100}
+            AddHandler closer.Tick,
+                Sub()
+                    For Each register As FrmRegister In Application.OpenForms.OfType(Of FrmRegister).ToList()
+                        register.btnCancel.PerformClick()
+                    Next
+                End Sub
+            closer.Start()
+            start.Show()
+        End Using
+        Status.IsRegistered = True
+
+        Dim panels = Function() Application.OpenForms.OfType(Of FrmPanel1).Where(Function(panel) panel.Opacity = 1).ToList()
+        Assert.True(PumpUntil(Function() panels().Count = 2, 10000))
+        PumpUntil(Function() False, 2500)
+        Assert.Equal(2, Status.OpenPanels)
+        Dim first As FrmPanel1 = panels().Single(Function(panel) panel.GetType() Is GetType(FrmPanel1))
+        Dim second As FrmPanel1 = panels().Single(Function(panel) panel.GetType() Is GetType(FrmPanel2))
+        Assert.True(Me.table.Bounds.Contains(first.Location))
+        Assert.True(beta.Bounds.Contains(second.Location))
+
+        Dim before As Point = second.Location
+        beta.Location = New Point(beta.Left + 40, beta.Top + 30)
+        Assert.True(PumpUntil(Function() second.Location = New Point(before.X + 40, before.Y + 30), 3000))
+
+        Me.table.Close()
+        Assert.True(PumpUntil(Function() first.IsDisposed, 3000))
+        Assert.Equal(IntPtr.Zero, Globals.PanelHandles(1))
+        Assert.NotEqual(IntPtr.Zero, Globals.PanelHandles(2))
+
+        For Each window As Form In {beta, lobby, buyIn}
+            window.Close()
+        Next
+        Assert.True(PumpUntil(Function() second.IsDisposed, 3000))
+        start.Close()
     End Sub
 
     <Fact>

@@ -22,14 +22,22 @@ Partial Class ResizeLStart
         Me.components = New System.ComponentModel.Container()
         Me.LCont = New System.Windows.Forms.Label()
         Me.TimerTables = New System.Windows.Forms.Timer(Me.components)
+        Me.GridSettings = New System.Windows.Forms.PropertyGrid()
         Me.SuspendLayout()
         '
         'LCont
         '
-        Me.LCont.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.LCont.Dock = System.Windows.Forms.DockStyle.Top
         Me.LCont.Name = "LCont"
+        Me.LCont.Size = New System.Drawing.Size(260, 40)
         Me.LCont.Text = "0 panels open"
         Me.LCont.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'GridSettings
+        '
+        Me.GridSettings.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.GridSettings.Name = "GridSettings"
+        Me.GridSettings.ToolbarVisible = False
         '
         'TimerTables
         '
@@ -39,7 +47,8 @@ Partial Class ResizeLStart
         '
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.Gainsboro
-        Me.ClientSize = New System.Drawing.Size(260, 40)
+        Me.ClientSize = New System.Drawing.Size(260, 400)
+        Me.Controls.Add(Me.GridSettings)
         Me.Controls.Add(Me.LCont)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
@@ -50,4 +59,5 @@ Partial Class ResizeLStart
     End Sub
     Friend WithEvents LCont As System.Windows.Forms.Label
     Friend WithEvents TimerTables As System.Windows.Forms.Timer
+    Friend WithEvents GridSettings As System.Windows.Forms.PropertyGrid
 End Class

@@ -1,13 +1,15 @@
 Imports System.IO
 
 ''' <summary>
-''' The main window. Its label shows how many panels are open; closing it ends the program. While
-''' it is open, it lays a panel over each table window of the poker client.
+''' The main window. Its label shows how many panels are open, and its grid edits the settings;
+''' closing it ends the program. While it is open, it lays a panel over each table window of the
+''' poker client.
 ''' </summary>
 Public Class ResizeLStart
     ''' <summary>
     ''' Checks the saved password, asks for one when it does not match, opens the totals and
-    ''' quick-info windows as the settings say, then starts looking for table windows.
+    ''' quick-info windows as the settings say, shows the settings for editing, then starts looking
+    ''' for table windows.
     ''' </summary>
     Private Sub ResizeLStart_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Status.IsRegistered = Status.PasswordMatches(My.Settings.MyCode, My.Settings.Password)
@@ -23,7 +25,22 @@ Public Class ResizeLStart
             My.Forms.FrmQuickInfo.Show()
         End If
 
+        Me.GridSettings.SelectedObject = My.Settings
         Me.TimerTables.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Saves a setting changed in the grid. A new show mode, colour or font style is handed to the
+    ''' open panels: one pending update for each.
+    ''' </summary>
+    Private Sub GridSettings_PropertyValueChanged(ByVal s As Object, ByVal e As PropertyValueChangedEventArgs) Handles GridSettings.PropertyValueChanged
+        My.Settings.Save()
+        Select Case e.ChangedItem.PropertyDescriptor.Name
+            Case "ShowMode"
+                Globals.PendingShowModeUpdates = Status.OpenPanels
+            Case "MyWinsPlusColor", "MyWinsMinusColor", "TotHandsColor", "VPIPHandsColor", "VPIPWinsColor", "BorderColor", "LblFontStyle"
+                Globals.PendingColorUpdates = Status.OpenPanels
+        End Select
     End Sub
 
     ''' <summary>

@@ -14,6 +14,7 @@ Public Class PanelTests
 
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "pswv-tests-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly table As New Form()
+    Private start As ResizeLStart
 
     Public Sub New()
         Directory.CreateDirectory(Me.folder)
@@ -31,7 +32,10 @@ Public Class PanelTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        If Me.start IsNot Nothing Then Me.start.Close()
         Me.table.Close()
+        ' A panel closes itself once its table is gone.
+        PumpUntil(Function() ShownPanels().Count = 0, 3000)
         Me.table.Dispose()
         Directory.Delete(Me.folder, True)
     End Sub
@@ -88,11 +92,59 @@ Public Class PanelTests
         Assert.EndsWith("***********0" & Texts.PanelsSuffix(), pswinsviewer.My.MyProject.Forms.ResizeLStart.LCont.Text)
     End Sub
 
+    ''' <summary>
+    ''' Shows the start form as the program does, cancelling its register dialog, then registers by
+    ''' the test's own call.
+    ''' </summary>
+    Private Function ShowStartForm() As ResizeLStart
+        pswinsviewer.My.Settings.ShowTotWins = False
+        pswinsviewer.My.Settings.ShowInfoQuick = False
+        Me.start = pswinsviewer.My.MyProject.Forms.ResizeLStart
+        Using closer As New Timer() With {.Interval = 100}
+            AddHandler closer.Tick,
+                Sub()
+                    For Each register As FrmRegister In Application.OpenForms.OfType(Of FrmRegister).ToList()
+                        register.btnCancel.PerformClick()
+                    Next
+                End Sub
+            closer.Start()
+            Me.start.Show()
+        End Using
+        Status.IsRegistered = True
+        Return Me.start
+    End Function
+
+    ''' <summary>
+    ''' The panels that have finished showing and are not closing.
+    ''' </summary>
+    Private Shared Function ShownPanels() As List(Of FrmPanel1)
+        Return Application.OpenForms.OfType(Of FrmPanel1).Where(Function(panel) panel.Visible AndAlso panel.Opacity = 1).ToList()
+    End Function
+
+    ''' <summary>
+    ''' Types a value into the start form's settings grid, on the setting's row, and presses Enter.
+    ''' </summary>
+    Private Shared Sub EditSetting(ByVal start As ResizeLStart, ByVal name As String, ByVal value As String)
+        Dim root As GridItem = start.GridSettings.SelectedGridItem
+        Do While root.Parent IsNot Nothing
+            root = root.Parent
+        Loop
+        ' The rows stand under their categories.
+        start.GridSettings.SelectedGridItem = root.GridItems.Cast(Of GridItem)().SelectMany(Function(category) category.GridItems.Cast(Of GridItem)()).First(Function(row) row.Label = name)
+        Dim controls As New List(Of Control) From {start.GridSettings}
+        Dim index As Integer = 0
+        Do While index < controls.Count
+            controls.AddRange(controls(index).Controls.Cast(Of Control)())
+            index += 1
+        Loop
+        Dim box As TextBox = controls.OfType(Of TextBox)().First(Function(control) control.Visible)
+        box.Text = value
+        Dim enter As Message = Message.Create(box.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero)
+        box.PreProcessMessage(enter)
+    End Sub
+
     <Fact>
     Public Sub StartFormOpensPanelsOverTablesThatFollowThem()
-        Dim settings = pswinsviewer.My.Settings
-        settings.ShowTotWins = False
-        settings.ShowInfoQuick = False
         Dim beta As New Form() With {.Text = "Beta - 0.02/0.05", .StartPosition = FormStartPosition.Manual}
         beta.SetBounds(300, 150, 800, 600)
         Dim lobby As New Form() With {.Text = "Lobby - 3 tables"}
@@ -102,25 +154,12 @@ Public Class PanelTests
             window.Show()
         Next
 
-        Dim start As ResizeLStart = pswinsviewer.My.MyProject.Forms.ResizeLStart
-        Using closer As New Timer() With {.Interval = 100}
-            AddHandler closer.Tick,
-                Sub()
-                    For Each register As FrmRegister In Application.OpenForms.OfType(Of FrmRegister).ToList()
-                        register.btnCancel.PerformClick()
-                    Next
-                End Sub
-            closer.Start()
-            start.Show()
-        End Using
-        Status.IsRegistered = True
-
-        Dim panels = Function() Application.OpenForms.OfType(Of FrmPanel1).Where(Function(panel) panel.Opacity = 1).ToList()
-        Assert.True(PumpUntil(Function() panels().Count = 2, 10000))
+        Dim start As ResizeLStart = ShowStartForm()
+        Assert.True(PumpUntil(Function() ShownPanels().Count = 2, 10000))
         PumpUntil(Function() False, 2500)
         Assert.Equal(2, Status.OpenPanels)
-        Dim first As FrmPanel1 = panels().Single(Function(panel) panel.GetType() Is GetType(FrmPanel1))
-        Dim second As FrmPanel1 = panels().Single(Function(panel) panel.GetType() Is GetType(FrmPanel2))
+        Dim first As FrmPanel1 = ShownPanels().Single(Function(panel) panel.GetType() Is GetType(FrmPanel1))
+        Dim second As FrmPanel1 = ShownPanels().Single(Function(panel) panel.GetType() Is GetType(FrmPanel2))
         Assert.True(Me.table.Bounds.Contains(first.Location))
         Assert.True(beta.Bounds.Contains(second.Location))
 
@@ -137,7 +176,38 @@ Public Class PanelTests
             window.Close()
         Next
         Assert.True(PumpUntil(Function() second.IsDisposed, 3000))
-        start.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ShowModeEditedOnStartFormRearrangesOpenPanel()
+        Dim settings = pswinsviewer.My.Settings
+        settings.ShowMode = "AC00"
+        Dim start As ResizeLStart = ShowStartForm()
+        Assert.True(PumpUntil(Function() ShownPanels().Count = 1, 10000))
+        Dim panel As FrmPanel1 = ShownPanels().Single()
+        Assert.Equal(1, panel.lblMyWins.Left)
+
+        EditSetting(start, "ShowMode", "CA00")
+        Assert.True(PumpUntil(Function() panel.lblTotHands.Left = 1 AndAlso panel.lblMyWins.Left = panel.lblTotHands.Right + 1, 3000))
+        Assert.Equal(0, Globals.PendingShowModeUpdates)
+        settings.Reload()
+        Assert.Equal("CA00", settings.ShowMode)
+
+    End Sub
+
+    <Fact>
+    Public Sub ColourEditedOnStartFormRecoloursOpenPanel()
+        Dim settings = pswinsviewer.My.Settings
+        settings.MyWinsPlusColor = CType(New ColorConverter().ConvertFromInvariantString(CStr(settings.Properties("MyWinsPlusColor").DefaultValue)), Color)
+        Dim start As ResizeLStart = ShowStartForm()
+        Assert.True(PumpUntil(Function() ShownPanels().Count = 1, 10000))
+        Dim panel As FrmPanel1 = ShownPanels().Single()
+        Assert.NotEqual(Color.Blue, panel.lblMyWins.BackColor)
+
+        EditSetting(start, "MyWinsPlusColor", "Blue")
+        Assert.True(PumpUntil(Function() panel.lblMyWins.BackColor = Color.Blue, 3000))
+        Assert.Equal(0, Globals.PendingColorUpdates)
+
     End Sub
 
     <Fact>

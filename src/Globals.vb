@@ -71,12 +71,22 @@ Public Module Globals
     ''' True while a top-level window whose title holds BuyInTitle is open.
     ''' </summary>
     Public Function IsBuyInOpen() As Boolean
+        For Each hwnd As IntPtr In TopLevelWindows()
+            If GetWindowTitle(hwnd).Contains(BuyInTitle) Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' The top-level windows, stepped through with FindWindowEx (no class, no title); the next one
+    ''' is asked for only when the caller moves on.
+    ''' </summary>
+    Public Iterator Function TopLevelWindows() As IEnumerable(Of IntPtr)
         Dim hwnd As IntPtr = NativeMethods.FindWindowEx(IntPtr.Zero, IntPtr.Zero, Nothing, Nothing)
         Do While hwnd <> IntPtr.Zero
-            If GetWindowTitle(hwnd).Contains(BuyInTitle) Then Return True
+            Yield hwnd
             hwnd = NativeMethods.FindWindowEx(IntPtr.Zero, hwnd, Nothing, Nothing)
         Loop
-        Return False
     End Function
 
     ''' <summary>

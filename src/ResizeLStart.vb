@@ -52,19 +52,18 @@ Public Class ResizeLStart
         ' Stopped while panels open: a panel's load may show a modal dialog, and this timer would
         ' tick again inside it. A panel may also close this form, which ends the search.
         Me.TimerTables.Stop()
-        Dim hwnd As IntPtr = NativeMethods.FindWindowEx(IntPtr.Zero, IntPtr.Zero, Nothing, Nothing)
-        Do While hwnd <> IntPtr.Zero AndAlso Not Me.IsDisposed
+        For Each hwnd As IntPtr In Globals.TopLevelWindows()
+            If Me.IsDisposed Then Exit For
             If IsTableTitle(Globals.GetWindowTitle(hwnd)) AndAlso Array.IndexOf(Globals.PanelHandles, hwnd) < 0 Then
                 Dim slot As Integer = Array.IndexOf(Globals.PanelHandles, IntPtr.Zero, 1)
-                If slot < 0 Then Exit Do
+                If slot < 0 Then Exit For
                 Globals.PanelHandles(slot) = hwnd
                 Globals.PsWindowHandle = hwnd
                 ' The panel classes are named by their slot: FrmPanel1 to FrmPanel18.
                 Dim panelType As Type = GetType(FrmPanel1).Assembly.GetType(GetType(FrmPanel1).Namespace & ".FrmPanel" & slot)
                 CType(Activator.CreateInstance(panelType), Form).Show()
             End If
-            hwnd = NativeMethods.FindWindowEx(IntPtr.Zero, hwnd, Nothing, Nothing)
-        Loop
+        Next
         If Not Me.IsDisposed Then Me.TimerTables.Start()
     End Sub
 

@@ -357,7 +357,9 @@ Public Class FrmPanel1
     Private Sub ReadNewHands() 'LEGGO LE ULTIME COSE INSERITE NEL FILE 
         Dim message As String = String.Empty
         Me.checkpoint = 222
-        Dim fileLength As Long
+        ' Starts at the current position, so a file that cannot be opened is read from the same
+        ' place on the next tick.
+        Dim fileLength As Long = Me.readPosition
 
         Try
             ' Opened with ReadWrite sharing so the poker client can keep writing to the file while
@@ -371,6 +373,8 @@ Public Class FrmPanel1
             If fileLength <= Me.readPosition Then Return
             Thread.Sleep(80) 'QUI ASPETTO UN PO
 
+            ' Nothing is read until the file opens again.
+            fileLength = Me.readPosition
             Using hhStream As New FileStream(Me.hhFilePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 ' The length is read again after the pause, so text written during the pause is
                 ' included and the saved position matches what was read.
@@ -417,6 +421,7 @@ Public Class FrmPanel1
                 Me.myWins = 0
                 Me.totalHands = 0
                 Me.vpipHands = 0
+                Me.vpipWins = 0
                 Me.vpipHand = False
                 Using logWriter As New StreamWriter(Globals.LogFolder & "PSWINSVIEWER.log", True)
                     logWriter.WriteLine("PS Window " & Me.tableName)
@@ -438,7 +443,7 @@ Public Class FrmPanel1
             End Using
         Finally
             ' Advancing in Finally means an error or an early return never causes the same bytes
-            ' to be read twice.
+            ' to be read twice; a failed open leaves the position where it was.
             Me.readPosition = fileLength 'RICORDA FINO A DOVE E' STATO LETTO IL FILE
         End Try
     End Sub

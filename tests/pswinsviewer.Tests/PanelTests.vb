@@ -84,6 +84,13 @@ Public Class PanelTests
         PumpUntil(Function() False, 4000)
         Assert.Equal("2", panel.lblTotHands.Text)
 
+        ' Ticks that cannot open the file while it is moved away keep the read position.
+        IO.File.Move(file, file & ".away")
+        PumpUntil(Function() False, 2000)
+        IO.File.Move(file & ".away", file)
+        PumpUntil(Function() False, 4000)
+        Assert.Equal("2", panel.lblTotHands.Text)
+
         Dim totals As FrmTotal = pswinsviewer.My.MyProject.Forms.FrmTotal
         Assert.Equal("2", totals.lblGames.Text)
         Assert.Equal(0.13.ToString("0.00", CultureInfo.CurrentCulture), totals.lblProfit.Text)

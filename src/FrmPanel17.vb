@@ -1,6 +1,6 @@
 Partial Public Class FrmPanel17
     ''' <summary>
-    ''' Default wikonstructor.
+    ''' Default constructor.
     ''' </summary>
     Public Sub New()
         ' Required for Windows Form Designer support.

@@ -18,7 +18,7 @@ Partial Public Class FrmQuickInfo
     ''' <summary>
     ''' Sets number of files viewed.
     ''' </summary>
-    Friend Sub FrmQuickInfo(ByVal numfiles As Integer)
+    Friend Sub ShowFileCount(ByVal numfiles As Integer)
         Me.lblNumfiles.Text = numfiles.ToString(CultureInfo.CurrentCulture)
     End Sub
 

@@ -7,7 +7,7 @@ Partial Public Class FrmRegister
     ''' <summary>
     ''' On paint panel.
     ''' </summary>
-    Private Sub FrmRegister(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Panel1.Paint
+    Private Sub Panel1_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Panel1.Paint
         Dim rect As New Rectangle(0, 0, Panel1.Width, Panel1.Height)
         ControlPaint.DrawBorder(e.Graphics, rect, Color.DarkGray, ButtonBorderStyle.Solid)
     End Sub
@@ -15,14 +15,14 @@ Partial Public Class FrmRegister
     ''' <summary>
     ''' On form closed.
     ''' </summary>
-    Private Sub FrmRegister(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub FrmRegister_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
         Me.Dispose()
     End Sub
 
     ''' <summary>
     ''' On load form, graphics buttons...
     ''' </summary>
-    Private Sub FrmRegister(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+    Private Sub FrmRegister_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Me.btnConfirm.Enabled = False
         Me.btnConfirm.BackColor = Color.LightGray
         Me.btnConfirm.ForeColor = Color.Gray

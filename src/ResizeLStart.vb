@@ -21,7 +21,7 @@ Public Class ResizeLStart
         End If
 
         If My.Settings.ShowInfoQuick Then
-            My.Forms.FrmQuickInfo.FrmQuickInfo(Me.CountHandHistoryFiles())
+            My.Forms.FrmQuickInfo.ShowFileCount(Me.CountHandHistoryFiles())
             My.Forms.FrmQuickInfo.Show()
         End If
 

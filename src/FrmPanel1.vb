@@ -112,7 +112,7 @@ Public Class FrmPanel1
             Using logWriter As New StreamWriter(Globals.LogFolder & "PSWINSVIEWER.log", True)
                 logWriter.WriteLine("PS Window " & Me.tableName)
                 logWriter.WriteLine("Error Form_Closing " & Now.ToString(CultureInfo.CurrentCulture))
-                logWriter.WriteLine("Error Form_Closing " & CStr(Me.checkpoint) & "***********" & ex.Message.ToString())
+                logWriter.WriteLine("Error Form_Closing " & Me.checkpoint & "***********" & ex.Message)
                 logWriter.WriteLine("**************************************************************************")
             End Using
         Finally
@@ -227,7 +227,7 @@ Public Class FrmPanel1
         Catch ex As Exception
             Using logWriter As New StreamWriter(Globals.LogFolder & "PSWINSVIEWER.log", True)
                 logWriter.WriteLine("PS Window " & Me.tableName)
-                logWriter.WriteLine("Error Form_Load (" & CStr(Me.checkpoint) & "): " & ex.Message.ToString())
+                logWriter.WriteLine("Error Form_Load (" & Me.checkpoint & "): " & ex.Message)
                 logWriter.WriteLine("**************************************************************************")
             End Using
         End Try
@@ -258,7 +258,7 @@ Public Class FrmPanel1
         Catch ex As Exception
             Using logWriter As New StreamWriter(Globals.LogFolder & "PSWINSVIEWER.log", True)
                 logWriter.WriteLine("PS Window " & Me.tableName)
-                logWriter.WriteLine("Error FrmPanel_Shown (" & CStr(Me.checkpoint) & "): " & ex.Message.ToString())
+                logWriter.WriteLine("Error FrmPanel_Shown (" & Me.checkpoint & "): " & ex.Message)
                 logWriter.WriteLine("**************************************************************************")
             End Using
         End Try
@@ -298,7 +298,6 @@ Public Class FrmPanel1
                         Exit For
                     End If
                 End If
-10:
             Next
 
             Me.checkpoint = 216
@@ -332,7 +331,7 @@ Public Class FrmPanel1
                 logWriter.WriteLine("PS Window " & Me.tableName)
                 logWriter.WriteLine("Error FrmPanel_TimePers " & Now.ToString(CultureInfo.CurrentCulture))
                 logWriter.WriteLine("Old file = " & Me.hhFilePath)
-                logWriter.WriteLine("Error FrmPanel_TimePers (" & CStr(Me.checkpoint) & "): " & ex.ToString())
+                logWriter.WriteLine("Error FrmPanel_TimePers (" & Me.checkpoint & "): " & ex.ToString())
                 logWriter.WriteLine("**************************************************************************")
             End Using
         Catch ex As Exception
@@ -340,7 +339,7 @@ Public Class FrmPanel1
                 logWriter.WriteLine("PS Window " & Me.tableName)
                 logWriter.WriteLine("Error FrmPanel_TimePers " & Now.ToString(CultureInfo.CurrentCulture))
                 logWriter.WriteLine("Old file = " & Me.hhFilePath)
-                logWriter.WriteLine("Error FrmPanel_TimePers (" & CStr(Me.checkpoint) & "): " & ex.Message.ToString())
+                logWriter.WriteLine("Error FrmPanel_TimePers (" & Me.checkpoint & "): " & ex.Message)
                 logWriter.WriteLine("**************************************************************************")
             End Using
         End Try
@@ -379,7 +378,6 @@ Public Class FrmPanel1
                 ' The length is read again after the pause, so text written during the pause is
                 ' included and the saved position matches what was read.
                 fileLength = hhStream.Length
-10:
                 Me.checkpoint = 224
                 hhStream.Seek(Me.readPosition, SeekOrigin.Begin)
                 Dim reader As New StreamReader(hhStream)
@@ -436,7 +434,7 @@ Public Class FrmPanel1
             Using logWriter As New StreamWriter(Globals.LogFolder & "PSWINSVIEWER.log", True)
                 logWriter.WriteLine("PS Window " & Me.tableName)
                 logWriter.WriteLine("Error FrmPanel_Tick " & Now.ToString(CultureInfo.CurrentCulture))
-                logWriter.WriteLine("Error FrmPanel_Tick (" & CStr(Me.checkpoint) & "): " & ex.Message.ToString())
+                logWriter.WriteLine("Error FrmPanel_Tick (" & Me.checkpoint & "): " & ex.Message)
                 logWriter.WriteLine("Old file = " & Me.hhFileName)
                 logWriter.WriteLine(message.Trim())
                 logWriter.WriteLine("**************************************************************************")
@@ -660,7 +658,7 @@ Public Class FrmPanel1
             Using logWriter As New StreamWriter(Globals.LogFolder & "PSWINSVIEWER.log", True)
                 logWriter.WriteLine("PS Window " & Me.tableName)
                 logWriter.WriteLine("Error FrmPanel_Parsing " & Now.ToString(CultureInfo.CurrentCulture))
-                logWriter.WriteLine("Error FrmPanel_Tick (" & CStr(Me.checkpoint) & "): " & ex.Message.ToString())
+                logWriter.WriteLine("Error FrmPanel_Tick (" & Me.checkpoint & "): " & ex.Message)
                 logWriter.WriteLine("Old file = " & Me.hhFileName)
                 logWriter.WriteLine("Parsing = " & handNumber)
                 logWriter.WriteLine(hand.Trim())
@@ -853,8 +851,7 @@ Public Class FrmPanel1
             If lines(index).StartsWith(Me.heroSeatPrefix, StringComparison.Ordinal) Then
                 amountText = lines(index).Substring(Me.heroSeatPrefix.Length).Replace("$"c, "€"c)
                 If Not amountText.Contains("€") Then Exit For
-                Dim amount As Double = Me.ReadAmounts(amountText, True)
-                winnings += amount
+                winnings += Me.ReadAmounts(amountText, True)
                 Exit For
             End If
         Next
@@ -913,7 +910,6 @@ Public Class FrmPanel1
     End Function
 
     Private Shared Function ExtractNumber(ByVal line As String) As String
-        Dim chars() As Char
         Dim digits As New StringBuilder
         Dim current As Char
         Select Case Globals.GameType
@@ -926,16 +922,14 @@ Public Class FrmPanel1
                 line = line.Substring(line.IndexOf("€", StringComparison.Ordinal) + 1)
         End Select
 
-        chars = line.ToCharArray()
-
         ' Digits are collected from the first digit on; once started, "." is kept and any other
         ' character ends the number, so "12.50 to" gives "12.50".
-        For Each current In chars
+        For Each current In line
             If IsNumeric(current) Then
                 digits.Append(current)
             End If
             If digits.Length > 0 Then
-                If CStr(current) = "." Then
+                If current = "."c Then
                     digits.Append(current)
                 ElseIf IsNumeric(current) = False Then
                     Exit For
@@ -1085,7 +1079,7 @@ Public Class FrmPanel1
             Using logWriter As New StreamWriter(Globals.LogFolder & "PSWINSVIEWER.log", True)
                 logWriter.WriteLine("PS Window " & Me.tableName)
                 logWriter.WriteLine("Error FormPosition_TimePers " & Now.ToString(CultureInfo.CurrentCulture))
-                logWriter.WriteLine("Error FormPosition_TimePers (" & CStr(Me.checkpoint) & "): " & ex.Message.ToString())
+                logWriter.WriteLine("Error FormPosition_TimePers (" & Me.checkpoint & "): " & ex.Message)
                 logWriter.WriteLine("**************************************************************************")
             End Using
         End Try
